@@ -136,7 +136,7 @@ Public Class Form1
         s = Regex.Replace(s, "(?i)pi", "[3; 7, 15, 1, 292, 1, 1, 1, 2, 1, 3, 1, 14, 2, 1, 1, 2, 2, 2, 2, 1, 84, 2, 1, 1, 15, 3, 13, 1, 4, 2, 6, 6, 99, 1, 2, 2, 6, 3, 5, 1, 1, 6, 8, 1, 7, 1, 2, 3, 7, 1, 2, 1, 1, 12, 1, 1, 1, 3, 1, 1, 8, 1, 1, 2, 1, 6, 1, 1, 5, 2, 2, 3, 1, 2, 4, 4, 16, 1, 161, 45, 1, 22, 1, 2, 2, 1, 4, 1, 2, ... ]")
         ' The leading space in phi does not matter because spaces are stripped below.
         s = Regex.Replace(s, "(?i)phi", phi)
-        s = Regex.Replace(s, "(?i)Euler's[ a-zA-Z]*", Eulers)
+        s = Regex.Replace(s, "(?i)Euler's[ a-zA-Z]*|Gamma", Eulers)
 
         ' Brackets and spaces are removed, so "[1;2,3]" and "1;2,3" parse the same.
         s = s.Replace("[", "").Replace("]", "").Replace(" ", "")
@@ -220,7 +220,7 @@ Public Class Form1
             ' taken as the operator.
             Dim opr As String = Regex.Match(s, " [-+*/] ").Value
 
-            Dim a = s.Split(opr)
+            Dim a = Split(s, opr)
             tbA.Text = a(0)
             tbB.Text = a(1)
             ' Keeps only the operator character between the two spaces.

@@ -1,0 +1,35 @@
+' Stand-in for the WebView2 control, Microsoft Edge's renderer hosted in a Windows Forms control.
+' Its runtime is a Windows program that these machines lack, so this plain control renders nothing:
+' NavigateToString shows the markup it was handed, as plain text, in the pane.
+Namespace Global.Microsoft.Web.WebView2.WinForms
+    Public Class WebView2
+        Inherits TextBox
+        Implements ISupportInitialize
+
+        Public Property AllowExternalDrop As Boolean
+        Public Property CreationProperties As Object
+        Public Property DefaultBackgroundColor As Color
+        Public Property ZoomFactor As Double = 1
+        Public Event ZoomFactorChanged As EventHandler
+
+        Public Sub New()
+            Multiline = True
+            [ReadOnly] = True
+            ScrollBars = ScrollBars.Both
+        End Sub
+
+        Public Function EnsureCoreWebView2Async() As Task
+            Return Task.CompletedTask
+        End Function
+
+        Public Sub NavigateToString(htmlContent As String)
+            Text = htmlContent
+        End Sub
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
+    End Class
+End Namespace
