@@ -261,6 +261,7 @@ Public Class Form1
                         cf = opB
                     Case 2
                         If cfResult Is Nothing Then Exit Sub
+                        IsInfinite = cfResult.IsInfinite
                         s = cfResult.ToString.Split("=").First
                         cf = cfResult
                 End Select
@@ -422,13 +423,19 @@ Public Class Form1
     End Sub
 
     Private Sub WebView21_ZoomFactorChanged(sender As Object, e As EventArgs) Handles WebView21.ZoomFactorChanged
+        ' The two sets below raise this event again; those changes are this handler's own.
+        Static nudging As Boolean
+        If nudging Then Exit Sub
         Dim d As Double
         Try
+            nudging = True
             d = WebView21.ZoomFactor
             WebView21.ZoomFactor = d + 0.001
             WebView21.ZoomFactor = d
         Catch ex As Exception
 
+        Finally
+            nudging = False
         End Try
     End Sub
 

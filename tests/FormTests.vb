@@ -74,6 +74,15 @@ Public Class FormTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ZoomSettlesAtTheUsersZoom()
+        Using form = Started()
+            Dim zoomed = Task.Run(Sub() form.WebView21.ZoomFactor = 1.5)
+            Assert.True(zoomed.Wait(10000))
+            Assert.Equal(1.5, form.WebView21.ZoomFactor)
+        End Using
+    End Sub
+
     <Theory>
     <InlineData(3, "[1;2,3,4]", "-", "[0;1,2]", "[0; 1, 3, 3, 2]")>
     <InlineData(12, "Gamma", "+", "0", "[0; 1, 1, 2, 1, 2, 1, 4, 3, 13, 5, 1, 1, 8, 1, 2, 4, 1, 1, 40, ...]")>
