@@ -151,7 +151,7 @@ Public Class Form1
         s = s.Replace(";", ",")
         ' The flag is Shared and is overwritten by every parse. Only the last parse's value
         ' survives.
-        IsInfinite = IIf(s.IndexOf("...") > -1, True, False)
+        IsInfinite = s.IndexOf("...") > -1
         s = Regex.Replace(s, ",\s*\.+\s*", "")
 
         a = Split(s, ",")
@@ -215,7 +215,7 @@ Public Class Form1
 
     Private Sub cbExamples_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbExamples.SelectedIndexChanged
         If cbExamples.SelectedIndex > -1 Then
-            Dim s As String = CStr(cbExamples.Items(cbExamples.SelectedIndex))
+            Dim s As String = cbExamples.Items(cbExamples.SelectedIndex)
             ' The operator is found by the spaces around it, so a "-" inside an operand is not
             ' taken as the operator.
             Dim opr As String = Regex.Match(s, " [-+*/] ").Value
