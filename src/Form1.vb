@@ -13,7 +13,7 @@ Public Class Form1
     Private opB As CF
     Private cfResult As CF = Nothing
 
-    Private WithEvents t As New Timer
+    Private WithEvents testTimer As New Timer
     Private IsATest As Boolean = False
     Public Shared IsInfinite As Boolean
     Public Shared posPeriodic As Integer = -1
@@ -32,8 +32,8 @@ Public Class Form1
     ''' <summary>
     ''' Stopping first makes the test loop run only once.
     ''' </summary>
-    Private Sub t_Tick(sender As Object, e As EventArgs) Handles t.Tick
-        t.Stop()
+    Private Sub testTimer_Tick(sender As Object, e As EventArgs) Handles testTimer.Tick
+        testTimer.Stop()
 
         ' A fixed seed makes every test run repeat the same inputs.
         Dim rnd As New Random(1)
@@ -464,8 +464,8 @@ Public Class Form1
                         vbCrLf &
                         " (Choose and see an example if you please) "
         If IsATest Then
-            t.Interval = 200
-            t.Start()
+            testTimer.Interval = 200
+            testTimer.Start()
         End If
         Text &= " -- " + My.Application.Info.Version.ToString
     End Sub
